@@ -38,7 +38,7 @@ Public Class General
             If DtDatos.Rows.Count > 0 Then bTieneCasillaActiva = True
             Return bTieneCasillaActiva
         Catch ex As System.Exception
-            ' An error also returns False, which looks the same as having no active row.
+            MessageBox.Show(ex.Message, "ComprobarSiTieneCasillaActiva", MessageBoxButtons.OK, MessageBoxIcon.Information)
             Return False
         End Try
 
@@ -98,11 +98,12 @@ Public Class General
 
         Try
 
-            ' Months count as 30 days and the result is integer-divided by 365. For example, 40
-            ' years, -2 months and +5 days gives (14600 - 60 + 5) / 365 = 39.
+            ' Months count as 31 days and years as 372, so the months and days only decide whether
+            ' this year's birthday has come. For example, 40 years, -2 months and +5 days gives
+            ' (14880 - 62 + 5) / 372 = 39.
             sSQL = " UPDATE PerAnexo SET " & _
-                            "      Edad =(((365 * year(getdate()))-(365*(year(Fecha)))) + " & _
-                            " 	(month(getdate())-month(Fecha))* 30 + 	(day(getdate()) - day(Fecha))) / 365 " & _
+                            "      Edad =(((372 * year(getdate()))-(372*(year(Fecha)))) + " & _
+                            " 	(month(getdate())-month(Fecha))* 31 + 	(day(getdate()) - day(Fecha))) / 372 " & _
                             "  WHERE IDPersonal = " & idTablaPrincipal & ""
 
             NGSQL.EjecutarSQL(sSQL, NEGGeneral.General.tipoAcceso.SqlServer)

@@ -34,7 +34,9 @@ Public Class BaseDeDatosTests
     <Fact>
     Public Sub ComprobarSiTieneCasillaActiva_FalsoSinFilaActivaOConError()
         Assert.False(New NEGPersonal.General(3, 0).ComprobarSiTieneCasillaActiva("PerHorario", "Personal"))
-        Assert.False(New NEGPersonal.General(1, 0).ComprobarSiTieneCasillaActiva("NoExiste", "Personal"))
+        Dim bActiva As Boolean = True
+        Assert.Equal("ComprobarSiTieneCasillaActiva", TituloDelMensaje(Sub() bActiva = New NEGPersonal.General(1, 0).ComprobarSiTieneCasillaActiva("NoExiste", "Personal")))
+        Assert.False(bActiva)
     End Sub
 
     <Fact>
@@ -47,6 +49,8 @@ Public Class BaseDeDatosTests
     Public Sub ActulizarEdadPersonal_GuardaLaEdadDeSuFormula()
         Call New NEGPersonal.General(1, 0).ActulizarEdadPersonal()
         Assert.Equal({39, 0}, Columna("SELECT Edad FROM PerAnexo ORDER BY IDPersonal"))
+        Call New NEGPersonal.General(2, 0).ActulizarEdadPersonal()
+        Assert.Equal({39, 25}, Columna("SELECT Edad FROM PerAnexo ORDER BY IDPersonal"))
     End Sub
 
     <Fact>
