@@ -57,20 +57,20 @@ Public Class General
     End Function
 
     Public Function CalcularEdad(ByVal fechaCumple As DateTime) As Integer
-        Dim dEdad As Integer
+        Dim nEdad As Integer
 
         Try
-            dEdad = Now.Year - fechaCumple.Year
+            nEdad = Now.Year - fechaCumple.Year
 
             ' Subtracts one while this year's birthday is still ahead. A 29 February birthday
             ' counts as not yet reached until 1 March in non-leap years.
             If Now.Month < fechaCumple.Month Then
-                dEdad = dEdad - 1
+                nEdad = nEdad - 1
             ElseIf Now.Month = fechaCumple.Month And Now.Day < fechaCumple.Day Then
-                dEdad = dEdad - 1
+                nEdad = nEdad - 1
             End If
 
-            Return dEdad
+            Return nEdad
         Catch ex As Exception
             MessageBox.Show(ex.Message, "CalcularEdad", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End Try
@@ -117,7 +117,7 @@ Public Class General
         Dim sSQL As String
         Dim sCodTurNoDisponibles As String
         Dim sSinDefinir As String
-        Dim sIncompleto As Boolean
+        Dim bIncompleto As Boolean
         Dim bResp As Boolean
         Dim npos As Integer
         Dim nControl As Integer
@@ -125,7 +125,7 @@ Public Class General
         Try
             sCodTurNoDisponibles = ""
             sSinDefinir = ""
-            sIncompleto = False
+            bIncompleto = False
             bResp = False
 
             ' Excludes row idTablaHija so that a schedule being edited does not clash with itself.
@@ -136,16 +136,16 @@ Public Class General
 
             For npos = 0 To DtDatos.Rows.Count - 1
                 If DtDatos.Rows(npos)("idTipDia").ToString = pidTipDia.ToString() Then
-                    sIncompleto = True
+                    bIncompleto = True
                     sCodTurNoDisponibles = sCodTurNoDisponibles & DtDatos.Rows(npos)("idTipDia").ToString & ","
 
                 End If
 
             Next
-            If sIncompleto Then
+            If bIncompleto Then
                 DtDatos.Columns.Clear()
                 ' Left drops the trailing comma. The list always has at least one code here
-                ' because sIncompleto is set only when one is appended.
+                ' because bIncompleto is set only when one is appended.
                 DtDatos = NGSQL.EjecutarSelect(" SELECT DesTipDia  FROM TipDia WHERE idTipDia Not IN (0," & Left(sCodTurNoDisponibles, sCodTurNoDisponibles.Length - 1) & ")", NEGGeneral.General.tipoAcceso.SqlServer)
 
                 ' If this lookup returns no rows, the duplicate still yields False but no message
