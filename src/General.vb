@@ -23,6 +23,7 @@ Public Class General
             Return CInt(DateDiff(DateInterval.Day, pFechaInicial, pFechaFin))
         Catch ex As System.Exception
             MessageBox.Show(ex.Message, "CalculoDiasEntreFechas", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return 0
         End Try
     End Function
 
@@ -73,6 +74,7 @@ Public Class General
             Return nEdad
         Catch ex As Exception
             MessageBox.Show(ex.Message, "CalcularEdad", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return 0
         End Try
     End Function
 
@@ -164,6 +166,7 @@ Public Class General
             Return bResp
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ComprobarSiEseDiaSemanalEstaDefinido", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return False
         End Try
     End Function
     Public Function ComprobarTipoCita(ByVal pidTipAgeCita As String) As Boolean
@@ -205,6 +208,7 @@ Public Class General
             Return bResp
         Catch ex As Exception
             MessageBox.Show(ex.Message, "ComprobarTipoCita", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            Return False
         End Try
     End Function
 
