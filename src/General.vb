@@ -48,8 +48,8 @@ Public Class General
     Public Function DevolverLetraDNI(ByVal pNumerosDNI As Integer) As String
         Try
             ' Mid is 1-based, so remainder 0 to 22 maps to positions 1 to 23. For example,
-            ' 12345678 Mod 23 = 14 gives position 15. A negative number gives a start below 1,
-            ' which throws, so the result is "".
+            ' 12345678 Mod 23 = 14 gives position 15. A negative number that is not a multiple of 23
+            ' gives a start below 1, which throws, so the result is "".
             Return Mid("TRWAGMYFPDXBNJZSQVHLCKE", (pNumerosDNI Mod 23) + 1, 1)
         Catch ex As System.Exception
             Return ""
