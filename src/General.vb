@@ -106,7 +106,7 @@ Public Class General
             sSQL = " UPDATE PerAnexo SET " & _
                             "      Edad =(((372 * year(getdate()))-(372*(year(Fecha)))) + " & _
                             " 	(month(getdate())-month(Fecha))* 31 + 	(day(getdate()) - day(Fecha))) / 372 " & _
-                            "  WHERE IDPersonal = " & idTablaPrincipal & ""
+                            "  WHERE IDPersonal = " & idTablaPrincipal
 
             NGSQL.EjecutarSQL(sSQL, NEGGeneral.General.tipoAcceso.SqlServer)
 
@@ -132,7 +132,7 @@ Public Class General
 
             ' Excludes row idTablaHija so that a schedule being edited does not clash with itself.
             sSQL = " SELECT idTipDia  FROM PerHorario  WHERE idPersonal = " & _
-            idTablaPrincipal.ToString & " AND       NOT idPerHorario = " & idTablaHija.ToString & ""
+            idTablaPrincipal.ToString & " AND       NOT idPerHorario = " & idTablaHija.ToString
 
             DtDatos = NGSQL.EjecutarSelect(sSQL, NEGGeneral.General.tipoAcceso.SqlServer)
 
